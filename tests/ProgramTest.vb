@@ -54,6 +54,7 @@ Public MustInherit Class ProgramTest
         Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE", False)
         Registry.LocalMachine.DeleteSubKeyTree("SYSTEM", False)
         Registry.CurrentUser.DeleteSubKeyTree("Software", False)
+        Registry.ClassesRoot.DeleteSubKeyTree("CLSID", False)
         For Each folder As String In {StartupPaths.AllUsersStartupFolder, StartupPaths.AllUsersDisableStartupFolder}
             If Directory.Exists(folder) Then Directory.Delete(folder, True)
         Next
