@@ -51,12 +51,7 @@ Public Class MyClsAutoRun
     ''' </summary>
     Public Function AddAutoItem(ByVal location As String, ByVal name As String, ByVal target As String) As String
         If location.StartsWith("HKEY_") Then
-            Dim mainKey As RegistryKey = Nothing
-            Dim subKey As String = ""
-            OperateRegistry.KeyStringToMainRegKeyAndSubKeyString(location, mainKey, subKey)
-            Using key As RegistryKey = mainKey.CreateSubKey(subKey)
-                key.SetValue(name, target)
-            End Using
+            Registry.SetValue(location, name, target)
             Return location
         End If
         Dim shortcutPath As String = Path.Combine(location, name & ".lnk")

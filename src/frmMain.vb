@@ -47,19 +47,21 @@ Public Class frmMain
                                     StartupPaths.NodeRegistryAllUsersRunWow64, StartupPaths.NodeRegistryAllUsersRunOnceWow64}
             ' The section is the one frmAdd offers for this key, else the key itself.
             Dim section As String = If(MyClsAutoRun.SectionLocations.FirstOrDefault(Function(pair) pair.Value = node).Key, node)
-            GetRegistryItems(node, section, node, True)
-            GetRegistryItems(node, section, node & "\" & MyClsAutoRun.DisabledKeyName, False)
+            GetRegistryItems(node, section, True)
+            GetRegistryItems(node, section, False)
         Next
-        GetFolderItems(StartupPaths.NodeStartupFolderAllUsers, "Startup folder\All Users", StartupPaths.AllUsersStartupFolder, True)
-        GetFolderItems(StartupPaths.NodeStartupFolderAllUsers, "Startup folder\All Users", StartupPaths.AllUsersDisableStartupFolder, False)
-        GetFolderItems(StartupPaths.NodeStartupFolderCurrentUser, "Startup folder\Current User", StartupPaths.CurrentUserStartupFolder, True)
-        GetFolderItems(StartupPaths.NodeStartupFolderCurrentUser, "Startup folder\Current User", StartupPaths.CurrentUserDisableStartupFolder, False)
+        GetFolderItems(StartupPaths.NodeStartupFolderAllUsers, "Startup folder\All Users", True)
+        GetFolderItems(StartupPaths.NodeStartupFolderAllUsers, "Startup folder\All Users", False)
+        GetFolderItems(StartupPaths.NodeStartupFolderCurrentUser, "Startup folder\Current User", True)
+        GetFolderItems(StartupPaths.NodeStartupFolderCurrentUser, "Startup folder\Current User", False)
         livStartup.EndUpdate()
         blnFilling = False
     End Sub
 
-    Private Sub GetRegistryItems(ByVal node As String, ByVal section As String, ByVal keyPath As String, ByVal enabled As Boolean)
+    ''' <summary>The values of the section's key, or of its holding subkey when not enabled.</summary>
+    Private Sub GetRegistryItems(ByVal node As String, ByVal section As String, ByVal enabled As Boolean)
         Try
+            Dim keyPath As String = MyClsAutoRun.GetKeyLocation(section, enabled, False)
             Dim mainKey As RegistryKey = Nothing
             Dim subKey As String = ""
             OperateRegistry.KeyStringToMainRegKeyAndSubKeyString(keyPath, mainKey, subKey)
@@ -73,9 +75,10 @@ Public Class frmMain
         End Try
     End Sub
 
-    Private Sub GetFolderItems(ByVal node As String, ByVal section As String, ByVal folder As String, ByVal enabled As Boolean)
+    ''' <summary>The files of the section's startup folder, or of its disabled twin when not enabled.</summary>
+    Private Sub GetFolderItems(ByVal node As String, ByVal section As String, ByVal enabled As Boolean)
         Try
-            For Each fileName As String In Directory.GetFiles(folder)
+            For Each fileName As String In Directory.GetFiles(MyClsAutoRun.GetKeyLocation(section, enabled, False))
                 ' A shortcut shows its target; any other file shows its own path.
                 Dim target As String = fileName
                 If Path.GetExtension(fileName).ToLower = ".lnk" Then
