@@ -68,6 +68,8 @@ Public Class frmMain
             Using key As RegistryKey = mainKey.OpenSubKey(subKey)
                 If key Is Nothing Then Return
                 For Each valueName As String In key.GetValueNames()
+                    ' A Windows key holds one startup entry, its value run; its other values are settings.
+                    If node.EndsWith(StartupPaths.WindowsRun) AndAlso valueName.ToLower <> "run" Then Continue For
                     AddStartupItem(node, valueName, Convert.ToString(key.GetValue(valueName)), section, enabled, keyPath)
                 Next
             End Using
@@ -137,11 +139,17 @@ Public Class frmMain
 
     Private Sub livStartup_ItemChecked(ByVal sender As Object, ByVal e As ItemCheckedEventArgs) Handles livStartup.ItemChecked
         If blnFilling Then Return
-        ' The entry moves between its enabled and its disabled location.
+        ' The entry moves between its enabled and its disabled location; a Startup-folder file moves as it is.
         Try
+            Dim location As String = MyClsAutoRun.GetKeyLocation(e.Item.SubItems(3).Text, e.Item.Checked, True)
+            If Not location.StartsWith("HKEY_") Then
+                location = Path.Combine(location, Path.GetFileName(CStr(e.Item.Tag)))
+                File.Move(CStr(e.Item.Tag), location)
+                e.Item.Tag = location
+                Return
+            End If
             MyClsAutoRun.DeleteSelectItem(e.Item)
-            e.Item.Tag = MyClsAutoRun.AddAutoItem(MyClsAutoRun.GetKeyLocation(e.Item.SubItems(3).Text, e.Item.Checked, True),
-                                                  e.Item.Text, e.Item.SubItems(1).Text)
+            e.Item.Tag = MyClsAutoRun.AddAutoItem(location, e.Item.Text, e.Item.SubItems(1).Text)
         Catch ex As Exception
             MessageBox.Show(ex.Message, appTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try

@@ -6,6 +6,7 @@ Namespace DevComponents.AdvTree
 
         Public Sub New()
             CheckBoxes = True
+            FullRowSelect = True
             DrawMode = TreeViewDrawMode.OwnerDrawText
         End Sub
 
@@ -16,6 +17,11 @@ Namespace DevComponents.AdvTree
                 text = String.Join("  |  ", node.Cells.Select(Function(cell) cell.Text))
             End If
             Dim color As Color = If(e.Node.ForeColor.IsEmpty, ForeColor, e.Node.ForeColor)
+            If e.Node.IsSelected Then
+                ' The selected node is drawn in the system's selection colours.
+                e.Graphics.FillRectangle(SystemBrushes.Highlight, New Rectangle(e.Bounds.Location, TextRenderer.MeasureText(text, Font)))
+                color = SystemColors.HighlightText
+            End If
             TextRenderer.DrawText(e.Graphics, text, Font, e.Bounds.Location, color)
         End Sub
     End Class

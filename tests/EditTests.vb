@@ -61,25 +61,26 @@ Public Class EditTests
     <Fact>
     Public Sub UncheckingDisablesAndCheckingEnablesAnEntry()
         Registry.SetValue(hklmRun, "RegApp", "/bin/true -x")
-        Dim autoRun As New MyClsAutoRun
-        autoRun.AddAutoItem(autoRun.GetKeyLocation("Startup folder\All Users", True, True), "LinkApp", "/bin/ls -l")
-        Dim enabledLink As String = Path.Combine(StartupPaths.AllUsersStartupFolder, "LinkApp.lnk")
-        Dim disabledLink As String = Path.Combine(StartupPaths.AllUsersDisableStartupFolder, "LinkApp.lnk")
+        Dim enabledFile As String = Path.Combine(StartupPaths.AllUsersStartupFolder, "hello.sh")
+        Dim disabledFile As String = Path.Combine(StartupPaths.AllUsersDisableStartupFolder, "hello.sh")
+        Directory.CreateDirectory(StartupPaths.AllUsersStartupFolder)
+        File.WriteAllText(enabledFile, "echo hello")
         Using main As frmMain = ShowMain()
             Row(main, "RegApp").Checked = False
-            Row(main, "LinkApp").Checked = False
+            Row(main, "hello").Checked = False
             Assert.Null(Registry.GetValue(hklmRun, "RegApp", Nothing))
             Assert.Equal("/bin/true -x", Registry.GetValue(hklmRun & "\WINAPP_DISABLED_KEY", "RegApp", Nothing))
-            Assert.Equal({False, True}, {File.Exists(enabledLink), File.Exists(disabledLink)})
+            Assert.False(File.Exists(enabledFile))
+            Assert.Equal("echo hello", File.ReadAllText(disabledFile))
 
             Row(main, "RegApp").Checked = True
-            Row(main, "LinkApp").Checked = True
+            Row(main, "hello").Checked = True
             Assert.Null(Registry.GetValue(hklmRun & "\WINAPP_DISABLED_KEY", "RegApp", Nothing))
             Assert.Equal("/bin/true -x", Registry.GetValue(hklmRun, "RegApp", Nothing))
-            Assert.Equal({True, False}, {File.Exists(enabledLink), File.Exists(disabledLink)})
+            Assert.False(File.Exists(disabledFile))
+            Assert.Equal("echo hello", File.ReadAllText(enabledFile))
             main.GetAutoRun()
-            Assert.True(Row(main, "LinkApp").Checked)
-            Assert.Equal("/bin/ls -l", Row(main, "LinkApp").SubItems(1).Text)
+            Assert.True(Row(main, "hello").Checked)
         End Using
     End Sub
 

@@ -54,6 +54,9 @@ Public Class StartupListTests
     Public Sub DeleteItemsStartDeletesOnlyEntriesWhoseFileIsMissing()
         Registry.SetValue(StartupPaths.NodeRegistryCurrentUserRun, "Missing", """/nonexistent/app.exe"" -a")
         Registry.SetValue(StartupPaths.NodeRegistryCurrentUserRun, "Present", "/bin/true")
+        ' Of a Windows key, only the value run is a startup entry.
+        Registry.SetValue(StartupPaths.NodeRegistryAllUsersOtherWindows, "AppInit_DLLs", "/nope/hook.dll")
+        Registry.SetValue(StartupPaths.NodeRegistryAllUsersOtherWindows, "run", "/nope/gone.exe")
         Try
             Module_Main.Main({"DeleteItems"})
         Finally
@@ -61,6 +64,8 @@ Public Class StartupListTests
         End Try
         Assert.Null(Registry.GetValue(StartupPaths.NodeRegistryCurrentUserRun, "Missing", Nothing))
         Assert.Equal("/bin/true", Registry.GetValue(StartupPaths.NodeRegistryCurrentUserRun, "Present", Nothing))
+        Assert.Null(Registry.GetValue(StartupPaths.NodeRegistryAllUsersOtherWindows, "run", Nothing))
+        Assert.Equal("/nope/hook.dll", Registry.GetValue(StartupPaths.NodeRegistryAllUsersOtherWindows, "AppInit_DLLs", Nothing))
     End Sub
 
     <Fact>
