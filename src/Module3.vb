@@ -56,6 +56,7 @@ Module Module3
                     DefaultValue = GetDefaultValue(Value)
                     WriteShellServiceObjectDelayLoad(ListViewName, ListViewGroupName, ValueName, CurrentValue, DefaultValue)
                 Next
+                objRegKey.Close()
             Catch ex As Exception
 
             End Try
@@ -130,6 +131,7 @@ Module Module3
                 ' The row text is "Name = Value", so the part before the first "=" is the value
                 ' name once trimmed. For example, "cdburn = {fbeb...}" gives "cdburn".
                 objRegKey.DeleteValue(Trim(ListViewName.SelectedItems(0).Text.Split("=")(0)))
+                objRegKey.Close()
             Catch ex As Exception
 
             End Try
@@ -140,6 +142,7 @@ Module Module3
                 objRegKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\ShellServiceObjectDelayLoad", True)
                 Dim ValueName As String = Trim(ListViewName.SelectedItems(0).Text.Split("=")(0))
                 objRegKey.SetValue(ValueName, GetDefaultValue(ValueName))
+                objRegKey.Close()
             Catch ex As Exception
 
             End Try
@@ -354,7 +357,9 @@ Module Module3
                 If objRegKey Is Nothing Then
                     Return ""
                 Else
-                    Return objRegKey.GetValue("", "")
+                    Using objRegKey
+                        Return objRegKey.GetValue("", "")
+                    End Using
                 End If
             Catch ex As Exception
 
@@ -368,6 +373,7 @@ Module Module3
                 ' Here the row text is the bare value name, because GetShellExecuteHooks puts only
                 ' the name in column 0, so no split is needed.
                 objRegKey.DeleteValue(ListViewName.SelectedItems(0).Text)
+                objRegKey.Close()
             Catch ex As Exception
 
             End Try

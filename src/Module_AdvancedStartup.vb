@@ -96,8 +96,9 @@ Module Module_AdvancedStartup
                     GetShellServiceObjectDelayLoadDefaultValue = "Windows Portable Device"
                 Case "webcheckmymms"
                     GetShellServiceObjectDelayLoadDefaultValue = "Windows Webcheck component releasing service"
-                ' A blank value name matches this empty case and gets no default assigned.
+                ' A blank value name, the key's own default value, gets an empty default.
                 Case ""
+                    GetShellServiceObjectDelayLoadDefaultValue = ""
                 ' Unrecognised names get the unknown marker, so their status shows unknown instead
                 ' of being compared.
                 Case Else
@@ -762,14 +763,15 @@ Module Module_AdvancedStartup
 
         Private Function ValueNameExist(MainKey As RegistryKey, SubKeyName As String, ValueName As String) As Boolean
             Try
-                Dim subCmd As RegistryKey = MainKey.OpenSubKey(SubKeyName)
-                If subCmd IsNot Nothing Then
-                    Dim values() As String
-                    values = subCmd.GetValueNames()
-                    For Each value As String In values
-                        If value.ToLower = ValueName.ToLower Then Return True
-                    Next
-                End If
+                Using subCmd As RegistryKey = MainKey.OpenSubKey(SubKeyName)
+                    If subCmd IsNot Nothing Then
+                        Dim values() As String
+                        values = subCmd.GetValueNames()
+                        For Each value As String In values
+                            If value.ToLower = ValueName.ToLower Then Return True
+                        Next
+                    End If
+                End Using
             Catch ex As Exception
 
             End Try
@@ -813,8 +815,8 @@ Module Module_AdvancedStartup
                         Return False
                     Else
                         Try
-                            OperateRegistry.RenameSubKey(mainKey, keyName,
-                                                         ConvertKeyPath(enabled, keyName))
+                            If Not OperateRegistry.RenameSubKey(mainKey, keyName,
+                                                                ConvertKeyPath(enabled, keyName)) Then Return False
                             ' The holding name is used as a regex pattern. It contains only
                             ' letters and underscores, so it matches literally, but renaming it to
                             ' include regex metacharacters would change this split. Everything
@@ -858,7 +860,7 @@ Module Module_AdvancedStartup
                     ' The last path segment is moved under the holding subkey. The backslash left
                     ' behind by removing it serves as the separator. For example, "A\B\C" becomes
                     ' "A\B\WINAPP_DISABLED_KEY\C".
-                    Return oldKeyName.Replace(keyName, "") & disabledKeyName & "\" & keyName
+                    Return oldKeyName.Substring(0, oldKeyName.Length - keyName.Length) & disabledKeyName & "\" & keyName
                 End If
             Catch ex As Exception
             End Try

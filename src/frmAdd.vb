@@ -100,7 +100,8 @@ Public Class frmAdd
             MyClsAutoRun.AddAutoItem(MyClsAutoRun.GetKeyLocation(cboSection.Text, bAutoRun, True), txtName.Text, txtTarget.Text)
             objFrmMain.GetAutoRun()
             Application.DoEvents()
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         ' Reached after any exception as well; only a failed check above keeps the form open.
         Me.Close()

@@ -66,12 +66,18 @@ Public Class AdvancedTests
     <Fact>
     Public Sub CheckGoesBackWhenTheEntryCanNotMove()
         Registry.SetValue(winlogon, "Shell", "explorer.exe")
+        Registry.SetValue(components & disabled & "\{c2}", "StubPath", "/bin/true")
+        Registry.SetValue(components & disabled & "\{c2}", "IsInstalled", 1, RegistryValueKind.DWord)
         Using main As frmMain = ShowMain()
             Registry.LocalMachine.OpenSubKey(winlogon.Substring(19), True).DeleteValue("Shell")
+            Registry.LocalMachine.DeleteSubKeyTree(components.Substring(19) & disabled & "\{c2}")
             Dim shell As Node = TreeNode(main, "Winlogon", "Shell")
             shell.Checked = False
             Assert.True(shell.Checked)
             Assert.Equal(winlogon.Substring(19), shell.Cells(2).Text)
+            Dim component As Node = TreeNode(main, "Installed Components", "{c2}")
+            component.Checked = True
+            Assert.False(component.Checked)
         End Using
     End Sub
 
@@ -95,6 +101,7 @@ Public Class AdvancedTests
         Assert.Equal("<Unknown>", advanced.GetCurrentStatus("x.exe", "<Unknown>"))
 
         Assert.Equal("A\B\WINAPP_DISABLED_KEY\C", advanced.ConvertKeyPath(False, "A\B\C"))
+        Assert.Equal("A\C\WINAPP_DISABLED_KEY\C", advanced.ConvertKeyPath(False, "A\C\C"))
         Assert.Equal("A\B\C", advanced.ConvertKeyPath(True, "A\B\WINAPP_DISABLED_KEY\C"))
         Assert.Equal("A\B\WINAPP_DISABLED_KEY", advanced.ConvertValueKeyPath(False, "A\B"))
 

@@ -29,6 +29,7 @@ Public Class EditTests
     <Fact>
     Public Sub EditReplacesTheTargetAndKeepsTheCheckedState()
         Registry.SetValue(hklmRun & "\WINAPP_DISABLED_KEY", "App", "/bin/true")
+        Registry.SetValue(hklmRun, "Other", "/bin/true")
         Using main As frmMain = ShowMain()
             Row(main, "App").Selected = True
             Dim caption As String = ""
@@ -42,6 +43,15 @@ Public Class EditTests
             Assert.Equal("/bin/false", Registry.GetValue(hklmRun & "\WINAPP_DISABLED_KEY", "App", Nothing))
             Assert.False(Row(main, "App").Checked)
             Assert.Equal("/bin/false", Row(main, "App").SubItems(1).Text)
+
+            ' A section that can not be written (Mono has no current user's Startup folder) is reported.
+            Row(main, "Other").Selected = True
+            WithDialog(Of frmAdd)(AddressOf main.btnXEdit.PerformClick,
+                                  Sub(dialog)
+                                      dialog.cboSection.Text = "Startup folder\Current User"
+                                      dialog.btnXOK.PerformClick()
+                                  End Sub)
+            Assert.Single(MessageTexts)
         End Using
     End Sub
 
