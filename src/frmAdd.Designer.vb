@@ -145,7 +145,7 @@ Partial Class frmAdd
         Me.picOpenFile.TabIndex = 64
         Me.picOpenFile.TabStop = False
         '
-        'frmAddOrPro
+        'frmAdd
         '
         Me.AcceptButton = Me.btnXOK
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
@@ -165,7 +165,7 @@ Partial Class frmAdd
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = "frmAddOrPro"
+        Me.Name = "frmAdd"
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Panel1.ResumeLayout(False)
