@@ -13,21 +13,21 @@ Module Module_AdvancedStartup
         Private disabledKeyName As String = "WINAPP_DISABLED_KEY"
 
 #Region "MultiLanguage"
-        Private str1 As String = "<" & W10MPCL.MultiLanguage.C110_UNKNOWN + ">"
-        Private str2 As String = "<" & W10MPCL.MultiLanguage.C5_DISABLED + ">"
-        Private str3 As String = "<" & W10MPCL.MultiLanguage.C21_VALUE_NOT_EQUAL_TO_DEFAULT_VALUE + ">"
-        Private str4 As String = W10MPCL.MultiLanguage.C275_NORMAL
-        Private str5 As String = W10MPCL.MultiLanguage.C43_Microsoft_Windows
+        Private strUnknown As String = "<" & W10MPCL.MultiLanguage.C110_UNKNOWN + ">"
+        Private strDisabled As String = "<" & W10MPCL.MultiLanguage.C5_DISABLED + ">"
+        Private strNotDefault As String = "<" & W10MPCL.MultiLanguage.C21_VALUE_NOT_EQUAL_TO_DEFAULT_VALUE + ">"
+        Private strNormal As String = W10MPCL.MultiLanguage.C275_NORMAL
+        Private strMicrosoftWindows As String = W10MPCL.MultiLanguage.C43_Microsoft_Windows
         Private Sub MultiLanguage()
             ' English text is the initial value. Other languages overwrite each string by its
             ' index.
             If W10MPCL.MultiLanguage.CurrentLanguage = W10MPCL.MultiLanguage.LanguageType.English.ToString Then Return
 
-            W10MPCL.MultiLanguage.StringUpdateLangText(str1, 439)
-            W10MPCL.MultiLanguage.StringUpdateLangText(str2, 484)
-            W10MPCL.MultiLanguage.StringUpdateLangText(str3, 1439)
-            W10MPCL.MultiLanguage.StringUpdateLangText(str4, 945)
-            W10MPCL.MultiLanguage.StringUpdateLangText(str5, 1436)
+            W10MPCL.MultiLanguage.StringUpdateLangText(strUnknown, 439)
+            W10MPCL.MultiLanguage.StringUpdateLangText(strDisabled, 484)
+            W10MPCL.MultiLanguage.StringUpdateLangText(strNotDefault, 1439)
+            W10MPCL.MultiLanguage.StringUpdateLangText(strNormal, 945)
+            W10MPCL.MultiLanguage.StringUpdateLangText(strMicrosoftWindows, 1436)
         End Sub
 #End Region
 
@@ -102,7 +102,7 @@ Module Module_AdvancedStartup
                 ' Unrecognised names get the unknown marker, so their status shows unknown instead
                 ' of being compared.
                 Case Else
-                    GetShellServiceObjectDelayLoadDefaultValue = str1
+                    GetShellServiceObjectDelayLoadDefaultValue = strUnknown
             End Select
 
         End Function
@@ -156,7 +156,7 @@ Module Module_AdvancedStartup
                     values = MainKey.GetValueNames()
                     For Each ValueName As String In values
                         ' The unknown default makes every hook's status show unknown.
-                        GetValueNameItem(rootNode, Registry.LocalMachine.ToString, subKeyName, ValueName, str1, True)
+                        GetValueNameItem(rootNode, Registry.LocalMachine.ToString, subKeyName, ValueName, strUnknown, True)
                     Next
                 End If
 
@@ -168,7 +168,7 @@ Module Module_AdvancedStartup
                     values = MainKey.GetValueNames()
                     For Each ValueName As String In values
                         GetValueNameItem(rootNode, Registry.LocalMachine.ToString, subKeyName & "\" & disabledKeyName,
-                                         ValueName, str1, True)
+                                         ValueName, strUnknown, True)
                     Next
                 End If
             Catch ex As Exception
@@ -209,13 +209,13 @@ Module Module_AdvancedStartup
 
             End Try
         End Sub
-        Public Sub GetEachInstalledComponents(rootNode As Node, KeyName As RegistryKey, SubKeyName As String,
+        Public Sub GetEachInstalledComponents(rootNode As Node, ParentKey As RegistryKey, SubKeyName As String,
                                               EachKey As String)
             Dim tempCommand As String = ""
 
             Dim tempIsInstall As Byte
             Try
-                Dim subCmd As RegistryKey = KeyName.OpenSubKey(EachKey)
+                Dim subCmd As RegistryKey = ParentKey.OpenSubKey(EachKey)
                 If subCmd IsNot Nothing Then
                     tempCommand = CStr(subCmd.GetValue("StubPath", ""))
                 End If
@@ -225,36 +225,36 @@ Module Module_AdvancedStartup
                 tempIsInstall = CByte(subCmd.GetValue("IsInstalled", 0))
                 If tempCommand = "" OrElse tempIsInstall <> 1 Then Exit Sub
                 Dim oneNode As New Node
-                Dim aa As New Cell
-                Dim tempClsid As New Cell
+                Dim tempName As New Cell
+                Dim tempHive As New Cell
                 Dim tempHKey As New Cell
-                Dim tempApplication As New Cell
+                Dim tempValueName As New Cell
 
-                Dim tempDescription As New Cell
-                Dim tempCurrentStatus As New Cell
+                Dim tempValue As New Cell
+                Dim tempDefaultValue As New Cell
                 Dim tempFileDesc As New Cell
                 Dim tempCompany As New Cell
                 Dim tempImagePath As New Cell
-                Dim tempDoNotDelete As New Cell
+                Dim tempStatus As New Cell
                 Dim tempVerified As New Cell
 
                 ' Display name fallbacks, in order: the default value resolved as an indirect
                 ' resource string, then the raw default value, then the class name for the key
                 ' name, then the key name itself.
-                aa.Text = GetResourceStringFromFile.GetResourceFromIndirectString(CStr(subCmd.GetValue("", "")))
+                tempName.Text = GetResourceStringFromFile.GetResourceFromIndirectString(CStr(subCmd.GetValue("", "")))
 
-                If aa.Text = "" Then aa.Text = CStr(subCmd.GetValue("", ""))
-                If aa.Text = "" Then aa.Text = GetClassInfoFromClassID.GetClassName(EachKey)
-                If aa.Text = "" Then aa.Text = EachKey
+                If tempName.Text = "" Then tempName.Text = CStr(subCmd.GetValue("", ""))
+                If tempName.Text = "" Then tempName.Text = GetClassInfoFromClassID.GetClassName(EachKey)
+                If tempName.Text = "" Then tempName.Text = EachKey
 
-                tempClsid.Text = Registry.LocalMachine.ToString
+                tempHive.Text = Registry.LocalMachine.ToString
                 tempHKey.Text = SubKeyName & "\" & EachKey
 
-                tempApplication.Text = "StubPath"
-                tempDescription.Text = tempCommand
-                tempCurrentStatus.Text = GetInstalledComponentsDefaultVale(EachKey)
+                tempValueName.Text = "StubPath"
+                tempValue.Text = tempCommand
+                tempDefaultValue.Text = GetInstalledComponentsDefaultValue(EachKey)
 
-                tempImagePath.Text = ParseFilePath.GetFileImagePathFromCommandLine(tempDescription.Text)
+                tempImagePath.Text = ParseFilePath.GetFileImagePathFromCommandLine(tempValue.Text)
                 tempFileDesc.Text = GetFileDescription(tempImagePath.Text)
                 tempCompany.Text = GetFileCompany(tempImagePath.Text)
                 Dim disabled As Boolean = False
@@ -264,9 +264,9 @@ Module Module_AdvancedStartup
                 ' compared with its default.
                 If tempHKey.Text.Contains(disabledKeyName) Then
                     disabled = True
-                    tempDoNotDelete.Text = str2
+                    tempStatus.Text = strDisabled
                 Else
-                    tempDoNotDelete.Text = GetCurrentStatus(tempDescription.Text, tempCurrentStatus.Text)
+                    tempStatus.Text = GetCurrentStatus(tempValue.Text, tempDefaultValue.Text)
                 End If
 
 
@@ -275,25 +275,25 @@ Module Module_AdvancedStartup
                 ' The signer check ignores case. Any signer containing "microsoft" shows the
                 ' localized Windows label, and a missing signer shows as unknown.
                 If Verified = "" Then
-                    tempVerified.Text = str1
+                    tempVerified.Text = strUnknown
                 ElseIf Verified.ToLower.Contains("microsoft") Then
-                    tempVerified.Text = str5
+                    tempVerified.Text = strMicrosoftWindows
                 Else
                     tempVerified.Text = Verified
                 End If
 
 
-                oneNode.Text = aa.Text
+                oneNode.Text = tempName.Text
                 With oneNode
-                    .Cells.Add(tempClsid)
+                    .Cells.Add(tempHive)
                     .Cells.Add(tempHKey)
-                    .Cells.Add(tempApplication)
-                    .Cells.Add(tempDescription)
-                    .Cells.Add(tempCurrentStatus)
+                    .Cells.Add(tempValueName)
+                    .Cells.Add(tempValue)
+                    .Cells.Add(tempDefaultValue)
                     .Cells.Add(tempImagePath)
                     .Cells.Add(tempFileDesc)
                     .Cells.Add(tempCompany)
-                    .Cells.Add(tempDoNotDelete)
+                    .Cells.Add(tempStatus)
                     .Cells.Add(tempVerified)
                 End With
                 WriteAdvTree(rootNode, oneNode, Not disabled, "")
@@ -302,43 +302,43 @@ Module Module_AdvancedStartup
             End Try
         End Sub
 
-        Private Function GetInstalledComponentsDefaultVale(KeyName As String) As String
+        Private Function GetInstalledComponentsDefaultValue(KeyName As String) As String
             Select Case KeyName.ToLower
                 Case "{89820200-ecbd-11cf-8b85-00aa005b4340}"
                     ' Defaults are expanded here, so the stored StubPath must match the expanded
                     ' text, apart from case, to count as normal.
-                    GetInstalledComponentsDefaultVale =
+                    GetInstalledComponentsDefaultValue =
                         System.Environment.ExpandEnvironmentVariables("%SystemRoot%\system32\iernonu.exe")
                 Case "{89820200-ecbd-11cf-8b85-00aa005b4383}"
-                    GetInstalledComponentsDefaultVale =
+                    GetInstalledComponentsDefaultValue =
                         System.Environment.ExpandEnvironmentVariables("%SystemRoot%\system32\ie4uinit.exe")
                 Case "{2c7339cf-2b09-4501-b3f3-f3508c9228ed}"
-                    GetInstalledComponentsDefaultVale =
+                    GetInstalledComponentsDefaultValue =
                         System.Environment.ExpandEnvironmentVariables("%SystemRoot%\system32\regsvr32.exe /s %SystemRoot%\system32\mscories.dll")
                 Case "{44bba840-cc51-11cf-aafa-00aa00b6015c}"
-                    GetInstalledComponentsDefaultVale =
+                    GetInstalledComponentsDefaultValue =
                         System.Environment.ExpandEnvironmentVariables("%SystemRoot%\system32\rundll32.exe advpack.dll,LaunchINFSection %SystemRoot%\INF\msnetmtg.inf,BaseInstall")
                 Case "{44bba842-cc51-11cf-aafa-00aa00b6015b}"
-                    GetInstalledComponentsDefaultVale =
+                    GetInstalledComponentsDefaultValue =
                         System.Environment.ExpandEnvironmentVariables("%SystemRoot%\system32\rundll32.exe setupqry.dll,SetupCheckComponent")
                 Case "{44bba844-cc51-11cf-aafa-00aa00b6015b}"
-                    GetInstalledComponentsDefaultVale =
+                    GetInstalledComponentsDefaultValue =
                         System.Environment.ExpandEnvironmentVariables("%SystemRoot%\system32\rundll32.exe advpack.dll,LaunchINFSection %SystemRoot%\INF\mfc42.inf,MFC.CopyFiles")
                 Case "{44bba846-cc51-11cf-aafa-00aa00b6015c}"
-                    GetInstalledComponentsDefaultVale =
+                    GetInstalledComponentsDefaultValue =
                         System.Environment.ExpandEnvironmentVariables("%SystemRoot%\system32\rundll32.exe advpack.dll,LaunchINFSection %SystemRoot%\INF\iernonu.inf,BaseInstall")
                 Case "{44bba852-cc51-11cf-aafa-00aa00b6015c}"
-                    GetInstalledComponentsDefaultVale =
+                    GetInstalledComponentsDefaultValue =
                         System.Environment.ExpandEnvironmentVariables("%SystemRoot%\system32\rundll32.exe advpack.dll,LaunchINFSection %SystemRoot%\INF\msconfig.inf,BaseInstall")
                 Case "{4a77d7ae-0b72-11d2-8d61-00a0c9686213}"
-                    GetInstalledComponentsDefaultVale =
+                    GetInstalledComponentsDefaultValue =
                         System.Environment.ExpandEnvironmentVariables("%SystemRoot%\system32\rundll32.exe advpack.dll,LaunchINFSection %SystemRoot%\INF\dvd.inf,BaseInstall")
                 Case "{6bf52a52-394a-11d3-b153-00c04f79faa6}"
-                    GetInstalledComponentsDefaultVale =
+                    GetInstalledComponentsDefaultValue =
                         System.Environment.ExpandEnvironmentVariables("%ProgramFiles%\Windows Media Player\wmplayer.exe /Prefetch:7")
 
                 Case Else
-                    GetInstalledComponentsDefaultVale = str1
+                    GetInstalledComponentsDefaultValue = strUnknown
             End Select
         End Function
 
@@ -378,62 +378,62 @@ Module Module_AdvancedStartup
                     eachDllArray = sysNames.Split(","c)
                     For Each eachSys As String In eachDllArray
                         Dim oneNode As New Node
-                        Dim aa As New Cell
-                        Dim tempClsid As New Cell
+                        Dim tempName As New Cell
+                        Dim tempHive As New Cell
                         Dim tempHKey As New Cell
-                        Dim tempApplication As New Cell
-                        Dim tempCurrentStatus As New Cell
-                        Dim tempDescription As New Cell
+                        Dim tempValueName As New Cell
+                        Dim tempDefaultValue As New Cell
+                        Dim tempValue As New Cell
                         Dim tempFileDesc As New Cell
                         Dim tempCompany As New Cell
                         Dim tempImagePath As New Cell
-                        Dim tempDoNotDelete As New Cell
+                        Dim tempStatus As New Cell
                         Dim tempVerified As New Cell
 
                         ' GetFileName can throw on characters that are invalid in a path. The node
                         ' name is then left blank, but the entry is still listed.
                         Try
-                            aa.Text = System.IO.Path.GetFileName(eachSys)
+                            tempName.Text = System.IO.Path.GetFileName(eachSys)
                         Catch ex As Exception
 
                         End Try
 
-                        tempClsid.Text = Registry.LocalMachine.ToString
+                        tempHive.Text = Registry.LocalMachine.ToString
                         tempHKey.Text = subKeyName
 
-                        tempApplication.Text = "AppInit_DLLs"
-                        tempDescription.Text = eachSys
-                        tempCurrentStatus.Text = ""
-                        tempImagePath.Text = ParseFilePath.GetFileImagePathFromCommandLine(tempDescription.Text)
+                        tempValueName.Text = "AppInit_DLLs"
+                        tempValue.Text = eachSys
+                        tempDefaultValue.Text = ""
+                        tempImagePath.Text = ParseFilePath.GetFileImagePathFromCommandLine(tempValue.Text)
                         tempFileDesc.Text = GetFileDescription(tempImagePath.Text)
                         tempCompany.Text = GetFileCompany(tempImagePath.Text)
 
                         ' Every AppInit DLL is marked as differing from default without any
                         ' comparison. The checkbox state comes from the enabled argument, not from
                         ' the path.
-                        tempDoNotDelete.Text = str3
+                        tempStatus.Text = strNotDefault
 
                         Dim Verified As String = FileDirectoryInfo.GetSigner(tempImagePath.Text)
 
                         If Verified = "" Then
-                            tempVerified.Text = str1
+                            tempVerified.Text = strUnknown
                         ElseIf Verified.ToLower.Contains("microsoft") Then
-                            tempVerified.Text = str5
+                            tempVerified.Text = strMicrosoftWindows
                         Else
                             tempVerified.Text = Verified
                         End If
 
-                        oneNode.Text = aa.Text
+                        oneNode.Text = tempName.Text
                         With oneNode
-                            .Cells.Add(tempClsid)
+                            .Cells.Add(tempHive)
                             .Cells.Add(tempHKey)
-                            .Cells.Add(tempApplication)
-                            .Cells.Add(tempDescription)
-                            .Cells.Add(tempCurrentStatus)
+                            .Cells.Add(tempValueName)
+                            .Cells.Add(tempValue)
+                            .Cells.Add(tempDefaultValue)
                             .Cells.Add(tempImagePath)
                             .Cells.Add(tempFileDesc)
                             .Cells.Add(tempCompany)
-                            .Cells.Add(tempDoNotDelete)
+                            .Cells.Add(tempStatus)
                             .Cells.Add(tempVerified)
                         End With
                         WriteAdvTree(rootNode, oneNode, enabled, "32")
@@ -600,16 +600,16 @@ Module Module_AdvancedStartup
                                      Optional IsREG_MULTI_SZ As Boolean = False)
             Try
                 Dim oneNode As New Node
-                Dim aa As New Cell
-                Dim tempClsid As New Cell
+                Dim tempName As New Cell
+                Dim tempHive As New Cell
                 Dim tempHKey As New Cell
-                Dim tempApplication As New Cell
-                Dim tempDescription As New Cell
-                Dim tempCurrentStatus As New Cell
+                Dim tempValueName As New Cell
+                Dim tempValue As New Cell
+                Dim tempDefaultValue As New Cell
                 Dim tempFileDesc As New Cell
                 Dim tempCompany As New Cell
                 Dim tempImagePath As New Cell
-                Dim tempDoNotDelete As New Cell
+                Dim tempStatus As New Cell
                 Dim tempVerified As New Cell
 
                 Dim MainKey As RegistryKey = Nothing
@@ -625,13 +625,13 @@ Module Module_AdvancedStartup
                     ' Here the value name itself is treated as the class ID. It supplies both the
                     ' display name and, below, the path the image is parsed from.
                     If FromValueNameGetInfo = True Then
-                        aa.Text = GetClassInfoFromClassID.GetClassName(ValueName)
+                        tempName.Text = GetClassInfoFromClassID.GetClassName(ValueName)
                     Else
-                        aa.Text = ValueName
+                        tempName.Text = ValueName
                     End If
-                    tempClsid.Text = MainKeyString
+                    tempHive.Text = MainKeyString
                     tempHKey.Text = SubKeyName
-                    tempApplication.Text = ValueName
+                    tempValueName.Text = ValueName
                     Try
                         Dim subCmd As RegistryKey = MainKey.OpenSubKey(tempHKey.Text)
                         If subCmd IsNot Nothing Then
@@ -641,28 +641,28 @@ Module Module_AdvancedStartup
                                 ' inner Catch leaves the description empty. Otherwise the lines
                                 ' are joined with line breaks, so an empty default flags any
                                 ' non-empty list.
-                                vm = CType(subCmd.GetValue(tempApplication.Text, Nothing), String())
+                                vm = CType(subCmd.GetValue(tempValueName.Text, Nothing), String())
                                 If vm IsNot Nothing Then
                                     For i As Int16 = 0 To vm.Length - 1
                                         If i = 0 Then
-                                            tempDescription.Text = vm(i)
+                                            tempValue.Text = vm(i)
                                         Else
-                                            tempDescription.Text &= vbNewLine & vm(i)
+                                            tempValue.Text &= vbNewLine & vm(i)
                                         End If
                                     Next
                                 End If
                             Else
-                                tempDescription.Text = CStr(subCmd.GetValue(tempApplication.Text, ""))
+                                tempValue.Text = CStr(subCmd.GetValue(tempValueName.Text, ""))
                             End If
                         End If
                     Catch ex As Exception
 
                     End Try
-                    tempCurrentStatus.Text = DefaultValue
+                    tempDefaultValue.Text = DefaultValue
                     If FromValueNameGetInfo = True Then
-                        tempImagePath.Text = ParseFilePath.GetFileImagePathFromCommandLine(tempApplication.Text)
+                        tempImagePath.Text = ParseFilePath.GetFileImagePathFromCommandLine(tempValueName.Text)
                     Else
-                        tempImagePath.Text = ParseFilePath.GetFileImagePathFromCommandLine(tempDescription.Text)
+                        tempImagePath.Text = ParseFilePath.GetFileImagePathFromCommandLine(tempValue.Text)
                     End If
                     tempFileDesc.Text = GetFileDescription(tempImagePath.Text)
                     tempCompany.Text = GetFileCompany(tempImagePath.Text)
@@ -670,9 +670,9 @@ Module Module_AdvancedStartup
 
                     If tempHKey.Text.Contains(disabledKeyName) Then
                         disabled = True
-                        tempDoNotDelete.Text = str2
+                        tempStatus.Text = strDisabled
                     Else
-                        tempDoNotDelete.Text = GetCurrentStatus(tempDescription.Text, tempCurrentStatus.Text)
+                        tempStatus.Text = GetCurrentStatus(tempValue.Text, tempDefaultValue.Text)
                     End If
 
                     ' Same signer mapping as for installed components: empty means unknown, and a
@@ -680,24 +680,24 @@ Module Module_AdvancedStartup
                     Dim Verified As String = FileDirectoryInfo.GetSigner(tempImagePath.Text)
 
                     If Verified = "" Then
-                        tempVerified.Text = str1
+                        tempVerified.Text = strUnknown
                     ElseIf Verified.ToLower.Contains("microsoft") Then
-                        tempVerified.Text = str5
+                        tempVerified.Text = strMicrosoftWindows
                     Else
                         tempVerified.Text = Verified
                     End If
 
-                    oneNode.Text = aa.Text
+                    oneNode.Text = tempName.Text
                     With oneNode
-                        .Cells.Add(tempClsid)
+                        .Cells.Add(tempHive)
                         .Cells.Add(tempHKey)
-                        .Cells.Add(tempApplication)
-                        .Cells.Add(tempDescription)
-                        .Cells.Add(tempCurrentStatus)
+                        .Cells.Add(tempValueName)
+                        .Cells.Add(tempValue)
+                        .Cells.Add(tempDefaultValue)
                         .Cells.Add(tempImagePath)
                         .Cells.Add(tempFileDesc)
                         .Cells.Add(tempCompany)
-                        .Cells.Add(tempDoNotDelete)
+                        .Cells.Add(tempStatus)
                         .Cells.Add(tempVerified)
                     End With
                     WriteAdvTree(rootNode, oneNode, Not disabled, "32")
@@ -731,9 +731,9 @@ Module Module_AdvancedStartup
                 SetAdvTree.SetNodeAsDisabledElementStyle(node)
             Else
                 ' Cells are read back by position: index 9 is the status cell added as
-                ' tempDoNotDelete, and index 6 in WriteAdvTree is the image path. Reordering the
+                ' tempStatus, and index 6 in WriteAdvTree is the image path. Reordering the
                 ' Cells.Add calls in any builder changes what these checks read.
-                If node.Cells(9).Text <> str4 Then
+                If node.Cells(9).Text <> strNormal Then
                     SetAdvTree.SetNodeAsCriticalElementStyle(node)
                 Else
                     SetAdvTree.SetNodeAsNormalElementStyle(node)
@@ -743,21 +743,21 @@ Module Module_AdvancedStartup
 
 
         Public Function GetCurrentStatus(Value As String, DefaultValue As String) As String
-            ' str1 is the "unknown" marker here and also the default that callers pass when no
+            ' strUnknown is both the status shown here and the default that callers pass when no
             ' expected value is known. Both sides read the same field after MultiLanguage runs, so
             ' the match still holds in any language.
-            If Not DefaultValue = str1 Then
+            If Not DefaultValue = strUnknown Then
                 ' Only case is ignored. "Explorer.exe" against the default "explorer.exe" is
                 ' normal, but "explorer.exe " with a trailing space, or a Userinit value without
                 ' its trailing comma, counts as differing. With an empty default, any non-empty
                 ' value is reported as differing.
                 If Value.ToLower = DefaultValue.ToLower Then
-                    GetCurrentStatus = str4
+                    GetCurrentStatus = strNormal
                 Else
-                    GetCurrentStatus = str3
+                    GetCurrentStatus = strNotDefault
                 End If
             Else
-                GetCurrentStatus = str1
+                GetCurrentStatus = strUnknown
             End If
         End Function
 
@@ -822,12 +822,12 @@ Module Module_AdvancedStartup
                             ' include regex metacharacters would change this split. Everything
                             ' before the first occurrence, plus the name, gives the holding key
                             ' itself.
-                            Dim newWINAPP_DISABLED_KEYName As String =
+                            Dim holdingKeyName As String =
                                     Regex.Split(keyName, disabledKeyName)(0) & disabledKeyName
                             ' The holding key is deleted only once no disabled subkeys remain
                             ' under it, so other disabled entries are never removed along with it.
-                            If mainKey.OpenSubKey(newWINAPP_DISABLED_KEYName).GetSubKeyNames.Length = 0 Then _
-                                mainKey.DeleteSubKeyTree(newWINAPP_DISABLED_KEYName)
+                            If mainKey.OpenSubKey(holdingKeyName).GetSubKeyNames.Length = 0 Then _
+                                mainKey.DeleteSubKeyTree(holdingKeyName)
                             Return True
                         Catch ex As Exception
                         End Try
@@ -852,8 +852,7 @@ Module Module_AdvancedStartup
                 If enabled = True Then
                     ' Enabling removes "\WINAPP_DISABLED_KEY" from the path.
                     ' "A\B\WINAPP_DISABLED_KEY\C" becomes "A\B\C".
-                    Dim keyName As String = oldKeyName.Replace("\" & disabledKeyName, "")
-                    Return keyName
+                    Return oldKeyName.Replace("\" & disabledKeyName, "")
                 Else
                     Dim tempString() As String = oldKeyName.Split("\"c)
                     Dim keyName As String = tempString(tempString.Length - 1)
@@ -869,8 +868,7 @@ Module Module_AdvancedStartup
         Public Function ConvertValueKeyPath(enabled As Boolean, oldKeyName As String) As String
             Try
                 If enabled = True Then
-                    Dim keyName As String = oldKeyName.Replace("\" & disabledKeyName, "")
-                    Return keyName
+                    Return oldKeyName.Replace("\" & disabledKeyName, "")
                 Else
                     ' Values move into a holding subkey directly beneath their own key.
                     ' "…\Winlogon" becomes "…\Winlogon\WINAPP_DISABLED_KEY", and enabling reverses
@@ -884,11 +882,9 @@ Module Module_AdvancedStartup
 
         Private Function GetFileDescription(FileName As String) As String
             Try
-                Dim myFileVersionInfo As FileVersionInfo
-                myFileVersionInfo = FileVersionInfo.GetVersionInfo(FileName)
                 ' Any failure, such as a missing file or an empty path, returns an empty
                 ' description.
-                Return myFileVersionInfo.FileDescription
+                Return FileVersionInfo.GetVersionInfo(FileName).FileDescription
             Catch ex As Exception
             End Try
             Return ""
@@ -896,10 +892,8 @@ Module Module_AdvancedStartup
 
         Private Function GetFileCompany(FileName As String) As String
             Try
-                Dim myFileVersionInfo As FileVersionInfo
-                myFileVersionInfo = FileVersionInfo.GetVersionInfo(FileName)
                 ' Any failure returns an empty company name.
-                Return myFileVersionInfo.CompanyName
+                Return FileVersionInfo.GetVersionInfo(FileName).CompanyName
             Catch ex As Exception
             End Try
             Return ""
