@@ -81,14 +81,14 @@ Module Module3
             ' compares equal and shows as normal.
             Return ""
         End Function
-        Private Sub WriteShellServiceObjectDelayLoad(ByVal ListViewName As ListView, ByVal ListViewGroupName As ListViewGroup, ByVal ValueName As String, ByVal CurrentValue As String, ByVal DefauleValue As String)
+        Private Sub WriteShellServiceObjectDelayLoad(ByVal ListViewName As ListView, ByVal ListViewGroupName As ListViewGroup, ByVal ValueName As String, ByVal CurrentValue As String, ByVal DefaultValue As String)
             Try
 
 
                 ' DeleteShellServiceObjectDelayLoad and RestoreShellServiceObjectDelayLoad parse
                 ' this "Name = Value" text back, so the format must stay in step with them.
                 arrItem(0) = ValueName & " = " & CurrentValue
-                If CurrentValue.ToLower = DefauleValue.ToLower Then
+                If CurrentValue.ToLower = DefaultValue.ToLower Then
                     arrItem(1) = "正常"
                     arrItem(2) = ""
                 Else
@@ -102,7 +102,7 @@ Module Module3
                         arrItem(2) = "删除"
                     End If
                 End If
-                strTip = "系统默认值： " & DefauleValue
+                strTip = "系统默认值： " & DefaultValue
                 objLVI = New ListViewItem(arrItem, ListViewGroupName)
                 If arrItem(1) <> "正常" Then
                     objLVI.ForeColor = Color.Red
@@ -216,18 +216,18 @@ Module Module3
         End Sub
 
         Private Sub WriteListView(ByVal ListViewName As ListView, ByVal ListViewGroupName As ListViewGroup, _
-                                               ByVal ValueName As String, ByVal CurrentValue As String, ByVal DefauleValue As String, ByVal Tag As String)
+                                               ByVal ValueName As String, ByVal CurrentValue As String, ByVal DefaultValue As String, ByVal Tag As String)
             arrItem(0) = ValueName & " = " & CurrentValue
             ' The comparison ignores case, so "explorer.exe" matches "Explorer.exe". Any other
             ' difference, even a missing trailing comma, counts as changed.
-            If CurrentValue.ToLower = DefauleValue.ToLower Then
+            If CurrentValue.ToLower = DefaultValue.ToLower Then
                 arrItem(1) = "正常"
                 arrItem(2) = ""
             Else
                 arrItem(1) = "已改动"
                 arrItem(2) = "恢复默认"
             End If
-            strTip = "系统默认值： " & DefauleValue
+            strTip = "系统默认值： " & DefaultValue
             objLVI = New ListViewItem(arrItem, ListViewGroupName)
             ' WriteListView only produces "正常" or "已改动", so this marks every row that differs from
             ' its default.

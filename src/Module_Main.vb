@@ -8,7 +8,7 @@ Module Module_Main
 
     Public blnEditMode As Boolean = False
 
-    Public blnStartArg As String = ""
+    Public strStartArg As String = ""
     Public blnStartDeleteInvalidItems As Boolean
 
     Public Enum EnumStartupType
@@ -25,7 +25,7 @@ Module Module_Main
             Else
                 ' Drops the first character of any other single argument; an empty argument makes
                 ' Remove throw.
-                blnStartArg = comArg(0).Remove(0, 1)
+                strStartArg = comArg(0).Remove(0, 1)
             End If
         End If
         ' Delete mode starts the same form without a taskbar entry.

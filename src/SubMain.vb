@@ -10,8 +10,8 @@ Module SubMain
             ' Drops the leading switch character: "/x" becomes "x".
             Arg = comArg(0).Remove(0, 1)
         End If
-        Dim test As New frmMain
-        test.Show()
+        Dim mainForm As New frmMain
+        mainForm.Show()
         ' Runs without a main form, so closing the window won't exit.
         Application.Run()
     End Sub

@@ -54,7 +54,7 @@ Public Class frmAdd
                     OpenFileDialog1.InitialDirectory = Path.GetDirectoryName(strTarget)
                     OpenFileDialog1.FileName = strTarget
                 Else
-                    OpenFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles).ToString
+                    OpenFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
                 End If
             End If
         Catch
